@@ -1,0 +1,11 @@
+using SQLite;
+
+namespace SQLite.Net
+{
+    /// <summary>
+    /// Has no members.
+    /// </summary>
+    public class ModelClass
+    {
+    }
+}
