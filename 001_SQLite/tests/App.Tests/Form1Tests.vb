@@ -22,8 +22,9 @@ Public Class Form1Tests
         Directory.Delete(dossier, True)
     End Sub
 
-    ' Copies the stand-in's files into the working folder and makes monitoring.db from its script.
-    Private Sub Stubs()
+    ' Copies the stand-in's files into the working folder, makes monitoring.db from its script and
+    ' opens Form1 there.
+    Private Sub Open()
         Dim src = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "stubs")
         For Each f In Directory.GetFiles(src, "*", SearchOption.AllDirectories)
             Dim dest = Path.Combine(dossier, f.Substring(src.Length + 1))
@@ -36,9 +37,6 @@ Public Class Form1Tests
                 cmd.ExecuteNonQuery()
             End Using
         End Using
-    End Sub
-
-    Private Sub Open()
         Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("fr-FR")
         Environment.CurrentDirectory = dossier
         form = New SQLite.Form1()
@@ -112,7 +110,6 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub LoadReadsTheUsersFilesAndBlocksTyping()
-        Stubs()
         Open()
         Assert.Equal({"Facture Globale", "Facture GPS", "Fournitures", "Impression Globale", "Impression GPS", "Papier", "Tous les enregistrements"},
                      Ctl(Of ComboBox)("ComboBox2").Items.Cast(Of String).ToArray())
@@ -127,7 +124,6 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub ParcourirListsTheTablesAndClearsTheGrid()
-        Stubs()
         Open()
         Charger("Papier")
         Dim db = Path.Combine(dossier, "monitoring.db")
@@ -142,7 +138,6 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub RequetesChoiceSetsTableFilterAndCompose()
-        Stubs()
         Open()
         Dim requetes = Ctl(Of ComboBox)("ComboBox2")
         Dim filtre = Ctl(Of TextBox)("TextBox2")
@@ -164,7 +159,6 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub ChargerSaysWhatIsMissing()
-        Stubs()
         Open()
         Ctl(Of TextBox)("TextBox1").Text = ""
         Assert.Equal("Veuillez sélectionner une base de données", Click("Button2"))
@@ -176,7 +170,6 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub ChargerFiltersOnPeriodOrganisationAndCondition()
-        Stubs()
         Open()
         Charger("Facture Globale")
         Assert.Equal(3, Grid.RowCount)
@@ -192,7 +185,6 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub PapierPricesOneAndTwoPapersAndSortingRecomputes()
-        Stubs()
         Open()
         Charger("Papier")
         Dim prix As New Dictionary(Of String, String) From {{"CYVORIA Paris", "9,528"}, {"CYVORIA Lyon", "7,94"}, {"GPS Nord", "0,397"}}
@@ -210,7 +202,6 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub BruteExportsEveryColumnWithHeaders()
-        Stubs()
         Open()
         Charger("Papier", "Paris")
         Dim csv = Path.Combine(dossier, "brute.csv")
@@ -221,7 +212,6 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub ComposeExportsTheInvoiceLayout()
-        Stubs()
         Open()
         Charger("Facture Globale", "Paris")
         Dim csv = Path.Combine(dossier, "compose.csv")
@@ -233,7 +223,6 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub ExportsSayTheListIsEmpty()
-        Stubs()
         Open()
         Ctl(Of ComboBox)("ComboBox2").SelectedItem = "Facture Globale"
         Assert.Equal("La liste est vide", Click("Button4"))
@@ -242,7 +231,6 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub QuitterClosesTheWindow()
-        Stubs()
         Open()
         Click("Button3")
         Assert.True(form.IsDisposed)
