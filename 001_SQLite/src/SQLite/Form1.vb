@@ -358,9 +358,11 @@ Public Class Form1
     ''' <summary>
     ''' The "Coût" column is not part of the bound DataTable, so its values do not follow the rows
     ''' when the grid is sorted. They are recomputed here with the same rules as the Papier branch
-    ''' of Button2_Click. This relies on the Papier column layout.
+    ''' of Button2_Click. This relies on the Papier column layout, so only a grid with the "Coût"
+    ''' column is touched.
     ''' </summary>
     Private Sub DataGridView1_Sorted(sender As Object, e As EventArgs) Handles DataGridView1.Sorted
+        If Not DataGridView1.Columns.Contains("Coût") Then Exit Sub
         Dim separate() As String
         Dim papier1 As String = ""
         Dim papier2 As String = ""
@@ -433,7 +435,7 @@ Public Class Form1
         If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
             Dim defaultname = SaveFileDialog1.FileName
             Dim i As Integer = 0
-            Dim sw As New StreamWriter(defaultname, False, System.Text.Encoding.UTF8)
+            Using sw As New StreamWriter(defaultname, False, System.Text.Encoding.UTF8)
             ' The column indices below assume the field layout of the Facture queries, the only
             ' ones that enable Button5. Each line ends with ";", which matches the header's
             ' trailing ";".
@@ -476,6 +478,7 @@ Public Class Form1
 
             Next
             sw.Close()
+            End Using
 
         End If
 

@@ -185,6 +185,8 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub PapierPricesOneAndTwoPapersAndSortingRecomputes()
+        Directory.CreateDirectory(Path.Combine(dossier, "Champs"))
+        File.WriteAllText(Path.Combine(dossier, "Champs", "Formats.txt"), "outputFormat, papertypeService, sheets, copies, submitter_organisation, documentName")
         Open()
         Charger("Papier")
         Dim prix As New Dictionary(Of String, String) From {{"CYVORIA Paris", "9,528"}, {"CYVORIA Lyon", "7,94"}, {"GPS Nord", "0,397"}}
@@ -198,6 +200,10 @@ Public Class Form1Tests
         Grid.Sort(Grid.Columns("sheets"), System.ComponentModel.ListSortDirection.Ascending)
         Assert.Equal("GPS Nord", Colonne("submitter_organisation")(0))
         verifie()
+        ' A query of the user's own with the paper in its second column keeps its data on sorting.
+        Charger("Formats")
+        Grid.Sort(Grid.Columns("sheets"), System.ComponentModel.ListSortDirection.Ascending)
+        Assert.Equal({"Notes.pdf", "Rapport annuel.pdf"}, Colonne("documentName"))
     End Sub
 
     <Fact>

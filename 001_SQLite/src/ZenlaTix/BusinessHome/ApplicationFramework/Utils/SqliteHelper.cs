@@ -44,6 +44,7 @@ namespace ZenlaTix.BusinessHome.ApplicationFramework.Utils
             }
             finally
             {
+                cmd.Dispose();
                 conn.Close();
             }
         }
@@ -84,6 +85,7 @@ namespace ZenlaTix.BusinessHome.ApplicationFramework.Utils
             }
             finally
             {
+                cmd.Dispose();
                 conn.Close();
             }
         }
@@ -101,7 +103,7 @@ namespace ZenlaTix.BusinessHome.ApplicationFramework.Utils
             SQLiteConnection conn = new SQLiteConnection(AssembleConnectionString(databaseFile));
             SQLiteDataAdapter sda = new SQLiteDataAdapter(cmd);
             // Opened before Fill, so the adapter uses this open connection and leaves it open. The
-            // finally block closes it.
+            // finally block releases the adapter and the command, then closes it.
             conn.Open();
 
             PrepareCommand(cmd, conn, cmdText, ConvertParameter(commandParameters));
@@ -115,6 +117,8 @@ namespace ZenlaTix.BusinessHome.ApplicationFramework.Utils
             }
             finally
             {
+                sda.Dispose();
+                cmd.Dispose();
                 conn.Close();
             }
             return dt;
