@@ -1,3 +1,4 @@
+using System;
 using Android.App;
 using Android.Content;
 using Android.OS;
@@ -14,12 +15,18 @@ namespace SQLite.Net
     /// Holds one shared async connection that the repositories and activities read through a static
     /// field.
     /// </summary>
+    [Application]
     public class App:Application
     {
 
         public static SQLiteAsyncConnection SqlConnection;
 
         public App()
+        {
+            SqlConnection = PathRetriever.GetConnection();
+        }
+
+        public App(IntPtr handle, JniHandleOwnership transfer) : base(handle, transfer)
         {
             SqlConnection = PathRetriever.GetConnection();
         }

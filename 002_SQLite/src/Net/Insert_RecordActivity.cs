@@ -41,9 +41,9 @@ namespace SQLite.Net
         }
 
         /// <summary>
-        /// Builds a Dept from both text fields and starts inserting it without awaiting the result.
+        /// Builds a Dept from both text fields, inserts it and says so once the insert is done.
         /// </summary>
-        private void BtnInsert_Click(object sender, System.EventArgs e)
+        private async void BtnInsert_Click(object sender, System.EventArgs e)
         {
             
             List<Dept> StudentList = new List<Dept>();
@@ -59,9 +59,10 @@ namespace SQLite.Net
                 InsertDept.Loc = txtLoc.Text;
                 
 
-                // The task is not awaited, so the toast can appear before the row is written and
-                // any insert error goes unobserved.
+                // The task is awaited, so the toast appears only once the row is written, and an
+                // insert error is thrown here instead of the toast.
                 var InsertTask =  Dept.Insert(InsertDept);
+                await InsertTask;
 
                 // An async method always returns a task object, so this check is always true.
                 if (InsertTask != null)

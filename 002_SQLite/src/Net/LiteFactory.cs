@@ -100,9 +100,9 @@ namespace SQLite.NET
             var type = _sqLiteParameterType.Value;
             if (type != null)
             {
-                // The SqlDbType value is cast by number to DbType, so the two enums are not
-                // matched by name.
-                ret = Activator.CreateInstance(type, parameter.Name, (DbType)parameter.Type) as IDbDataParameter;
+                // The SqlDbType value is turned into its DbType by the framework's own mapping,
+                // since the two enums are numbered differently.
+                ret = Activator.CreateInstance(type, parameter.Name, new System.Data.SqlClient.SqlParameter { SqlDbType = parameter.Type }.DbType) as IDbDataParameter;
                 ret.Value = parameter.Value;
             }
             return ret;

@@ -7,7 +7,7 @@ namespace SQLite.NET
 {
     /// <summary>
     /// Wraps one engine command object; each Execute call reuses it by replacing the text and
-    /// appending to its parameter list.
+    /// the parameter list.
     /// </summary>
     public class SqlCommand : AbstractCommand
     {
@@ -38,7 +38,8 @@ namespace SQLite.NET
 
         private void AddParameters(IEnumerable<IParameter> parameters)
         {
-            // A null parameter list is allowed and adds nothing.
+            // A null parameter list is allowed and leaves the command with none.
+            _commnad.Parameters.Clear();
             if (parameters != null)
             {
                 foreach (var p in parameters)
@@ -48,8 +49,7 @@ namespace SQLite.NET
 
         public override int ExecuteNonQuery(string command, params IParameter[] parameters)
         {
-            // Parameters from earlier calls are never cleared, so a second call on the same
-            // instance carries them forward.
+            // Parameters from earlier calls are cleared, so each call binds only its own.
             _commnad.CommandText = command;
             AddParameters(parameters);
             return _commnad.ExecuteNonQuery();

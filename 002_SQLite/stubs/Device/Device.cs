@@ -1,6 +1,7 @@
 // Stand-in for an Android device: it does the host's part and no more. It creates the app's
-// Application subclass, starts the activity marked MainLauncher, shows the screen and the toasts,
-// and runs taps and typing on one UI thread whose looper lets an async handler finish.
+// Application subclass marked [Application] through its handle constructor, starts the activity
+// marked MainLauncher, shows the screen and the toasts, and runs taps and typing on one UI thread
+// whose looper lets an async handler finish.
 using System;
 using System.Collections.Concurrent;
 using System.IO;
@@ -9,6 +10,7 @@ using System.Reflection;
 using System.Text;
 using System.Threading;
 using Android.App;
+using Android.Runtime;
 using Android.Views;
 using Android.Widget;
 
@@ -22,7 +24,9 @@ public class Device
         Toasts();
         Run(() =>
         {
-            Activator.CreateInstance(types.Single(t => t.IsSubclassOf(typeof(Application))));
+            Type application = types.SingleOrDefault(t => t.GetCustomAttribute<ApplicationAttribute>() != null);
+            if (application != null)
+                Activator.CreateInstance(application, IntPtr.Zero, JniHandleOwnership.DoNotTransfer);
             Activity.Start(types.Single(t => t.GetCustomAttribute<ActivityAttribute>()?.MainLauncher == true));
         });
     }

@@ -27,6 +27,11 @@ namespace Android.OS
 
 namespace Android.Runtime
 {
+    public enum JniHandleOwnership
+    {
+        DoNotTransfer
+    }
+
     public static class ResourceIdManager
     {
         public static void UpdateIdValues()
@@ -46,6 +51,19 @@ namespace Android.Util
 namespace Android.App
 {
     public class Application : Context
+    {
+        public Application()
+        {
+        }
+
+        /// <summary>The constructor the host calls for the class marked [Application].</summary>
+        public Application(IntPtr javaReference, Android.Runtime.JniHandleOwnership transfer)
+        {
+        }
+    }
+
+    [AttributeUsage(AttributeTargets.Class)]
+    public sealed class ApplicationAttribute : Attribute
     {
     }
 

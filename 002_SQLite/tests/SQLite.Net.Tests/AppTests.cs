@@ -20,18 +20,8 @@ public class AppTests
         device.Tap("btn_InsertRecord");
     }
 
-    // The insert screen does not wait for its insert, so the row is looked for until it is there.
-    private static async Task<Dept> Stored(string deptName)
-    {
-        for (int i = 0; i < 50; i++)
-        {
-            Dept dept = await new DeptController().Get(d => d.DName == deptName);
-            if (dept != null)
-                return dept;
-            await Task.Delay(100);
-        }
-        return null;
-    }
+    // The insert screen waits for its insert, so the row is there once the tap is done.
+    private static Task<Dept> Stored(string deptName) => new DeptController().Get(d => d.DName == deptName);
 
     private string Label(string id) => device.View<TextView>(id).Text;
 
