@@ -24,9 +24,8 @@ public class Device
         Toasts();
         Run(() =>
         {
-            Type application = types.SingleOrDefault(t => t.GetCustomAttribute<ApplicationAttribute>() != null);
-            if (application != null)
-                Activator.CreateInstance(application, IntPtr.Zero, JniHandleOwnership.DoNotTransfer);
+            Activator.CreateInstance(types.Single(t => t.GetCustomAttribute<ApplicationAttribute>() != null),
+                IntPtr.Zero, JniHandleOwnership.DoNotTransfer);
             Activity.Start(types.Single(t => t.GetCustomAttribute<ActivityAttribute>()?.MainLauncher == true));
         });
     }
