@@ -46,11 +46,9 @@ namespace SQLite.Net
         private async void BtnInsert_Click(object sender, System.EventArgs e)
         {
             
-            List<Dept> StudentList = new List<Dept>();
-
             EditText txtDeptName = FindViewById<EditText>(Resource.Id.txtDeptName);
             EditText txtLoc = FindViewById<EditText>(Resource.Id.txtLoc);
-            var Dept = new DeptController();
+            var DeptController = new DeptController();
 
                             // DName and Loc are copied as typed, so empty text is saved as an
                             // empty string.
@@ -61,7 +59,7 @@ namespace SQLite.Net
 
                 // The task is awaited, so the toast appears only once the row is written, and an
                 // insert error is thrown here instead of the toast.
-                var InsertTask =  Dept.Insert(InsertDept);
+                var InsertTask =  DeptController.Insert(InsertDept);
                 await InsertTask;
 
                 // An async method always returns a task object, so this check is always true.
