@@ -477,7 +477,6 @@ Public Class Form1
                 sw.WriteLine(DataGridView1.Rows(i).Cells(20).Value.ToString & ";")
 
             Next
-            sw.Close()
             End Using
 
         End If
